@@ -329,7 +329,7 @@ Public Class form1
             tempverts(x).Z -= 2000
         Next
         Array.Copy(tempverts, 0, Verts, vertcount, tempverts.Length)
-        Array.Copy(temppolys, 0, polys, polycount - 1, temppolys.Length)
+        Array.Copy(temppolys, 0, polys, polycount, temppolys.Length)
         vertcount += tcount
         polycount += pcount
     End Sub
