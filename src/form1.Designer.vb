@@ -86,7 +86,7 @@ Partial Class form1
         'MenuStrip1
         '
         Me.MenuStrip1.AllowMerge = False
-        Me.MenuStrip1.AutoSize = False
+        Me.MenuStrip1.AutoSize = True
         Me.MenuStrip1.BackColor = System.Drawing.SystemColors.ButtonShadow
         Me.MenuStrip1.Dock = System.Windows.Forms.DockStyle.None
         Me.MenuStrip1.GripMargin = New System.Windows.Forms.Padding(0)
