@@ -88,6 +88,16 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J05_AModelThatCannotBeReadEndsTheProgram()
+        Directory.CreateDirectory(Path.Combine(NewFolder(), "ship1.obj"))
+        Dim p As Process = Launch("/c")
+        Dim box As Dictionary(Of String, Integer) = WindowOf(p, title:="LandFlyer")
+        Assert.False(p.HasExited)
+        Xdo("windowfocus --sync " & box("WINDOW") & " key Return")
+        Assert.True(Ended(p))
+    End Sub
+
+    <Fact>
     Public Sub J06_EveryFaceOfTheModelIsDrawn()
         Using f As form1 = Open(model1:=Square)
             f.Timer1.Stop()

@@ -89,13 +89,16 @@ Module Ui
         End Using
     End Function
 
-    ''' <summary>Waits for the started program's window and returns its X, Y, WIDTH and HEIGHT.</summary>
-    Function WindowOf(p As Process, Optional display As String = Nothing) As Dictionary(Of String, Integer)
+    ''' <summary>
+    ''' Waits for the started program's window of that title and returns its WINDOW id, X, Y,
+    ''' WIDTH and HEIGHT.
+    ''' </summary>
+    Function WindowOf(p As Process, Optional display As String = Nothing, Optional title As String = "Form1") As Dictionary(Of String, Integer)
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Dim id As String = ""
         Do While id = "" AndAlso sw.Elapsed.TotalSeconds < 30 AndAlso Not p.HasExited
             Threading.Thread.Sleep(250)
-            id = Xdo("search --onlyvisible --name ^Form1$", display).Trim()
+            id = Xdo("search --onlyvisible --name ^" & title & "$", display).Trim()
         Loop
         Assert.NotEqual("", id)
         Threading.Thread.Sleep(1500) ' the first frames
