@@ -42,7 +42,7 @@ Public Class form1
     Dim Obj_base_colour As Integer = &HFF010101
     Dim light_brightness As Integer
     Dim diffmult As Double = 0
-    Dim cfgfolder As String = Directory.GetCurrentDirectory.ToString
+    Dim cfgfolder As String = Application.StartupPath
     Dim mc As Vector3
     Dim gsizeX As Integer = 90
     Dim gsizeY As Integer = 116

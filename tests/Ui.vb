@@ -19,9 +19,11 @@ Module Ui
     ''' </summary>
     Function Open(Optional keepSettings As Boolean = False, Optional model1 As String = Nothing) As form1
         If Not keepSettings Then Registry.CurrentUser.DeleteSubKey("Software\LFlyer", False)
-        NewFolder()
+        Dim dir As String = NewFolder()
         If model1 IsNot Nothing Then File.WriteAllText("ship1.obj", model1)
         Dim f As New form1()
+        ' Here the program folder is the test runner's, so each form keeps its models in its own.
+        SetField(f, "cfgfolder", dir)
         f.Show()
         Pump(200)
         Return f
@@ -70,10 +72,15 @@ Module Ui
         Return seen
     End Function
 
-    ''' <summary>Starts LandFlyer.exe with arg in the current folder, on display (default: this one's).</summary>
+    ''' <summary>
+    ''' Starts a copy of LandFlyer.exe in the current folder with arg, on display (default: this
+    ''' one's). As the system starts a screensaver, the working folder is not the program's but
+    ''' one that cannot be written to: /proc.
+    ''' </summary>
     Function Launch(arg As String, Optional display As String = Nothing) As Process
-        Dim psi As New ProcessStartInfo("mono", """" & Exe & """ " & arg) With {
-            .UseShellExecute = False, .WorkingDirectory = Directory.GetCurrentDirectory()}
+        File.Copy(Exe, "LandFlyer.exe", True)
+        Dim psi As New ProcessStartInfo("mono", """" & Path.GetFullPath("LandFlyer.exe") & """ " & arg) With {
+            .UseShellExecute = False, .WorkingDirectory = "/proc"}
         If display IsNot Nothing Then psi.EnvironmentVariables("DISPLAY") = display
         Return Process.Start(psi)
     End Function
