@@ -225,6 +225,7 @@ Public Class form1
         Else
             Panel1.Left = 0
         End If
+        If bmp IsNot Nothing Then picbox.Image = Nothing : bmp.Dispose()
         bmp = New Bitmap(Swidth, Sheight, PixelFormat.Format32bppRgb)
         Me.Left = 0
         Me.Top = 0
