@@ -9,7 +9,7 @@ Imports System.Drawing.Drawing2D
 Imports Microsoft.VisualBasic
 Imports Microsoft.Win32
 Public Class form1
-    Private r2key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\LFlyer")
+    Private settingskey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\LFlyer")
     Private Const AlphaMask As Integer = &HFF000000
     Private Const RedMask As Integer = &HFF0000
     Private Const greenMask As Integer = &HFF00
@@ -17,7 +17,7 @@ Public Class form1
     Dim rec As New Rectangle(0, 0, 1, 1)
     Dim Swidth, Sheight As Integer
     Dim rng As New Random
-    Dim time_stuff As New Stopwatch
+    Dim draw_timer As New Stopwatch
     Dim picbox As New PictureBox
     Dim P_right As Boolean = True
     Dim screencenter As New Vector3
@@ -32,7 +32,7 @@ Public Class form1
     End Structure
     Dim polys(MAX) As Poly
     Dim normals(MAX) As System.Numerics.Vector3
-    Dim bigarray(10), Zbuffer(10) As Integer
+    Dim Colourbuffer(10), Zbuffer(10) As Integer
     Dim size_array As Integer
     Dim drawpolys As Boolean = True
     Dim modelcenter As New Vector3
@@ -43,7 +43,7 @@ Public Class form1
     Dim light_brightness As Integer
     Dim diffmult As Double = 0
     Dim cfgfolder As String = Application.StartupPath
-    Dim mc As Vector3
+    Dim shipcenter As Vector3
     Dim gsizeX As Integer = 90
     Dim gsizeY As Integer = 116
     Dim gstep As Single = 750
@@ -53,8 +53,8 @@ Public Class form1
     Dim loadedobjpolys As Integer = 0
     Dim Soffx As Integer = 0
     Dim Soffy As Integer = 0
-    Dim light_count As Double = 45
-    Dim cam_count As Double = 180
+    Dim light_angle As Double = 45
+    Dim cam_angle As Double = 180
     Dim shipr, shipg, shipb As Integer
     Dim mpos As Point
 
@@ -106,7 +106,7 @@ Public Class form1
     End Sub
 
     Private Sub CheckBox2_Click(sender As Object, e As EventArgs) Handles CheckBox2.Click
-        Dim sc As Integer
+        Dim zshift As Integer
         polycount = 0
         vertcount = 0
         loadedobjpolys = 0
@@ -160,30 +160,30 @@ Public Class form1
         If RadioButton1.Checked Then
             Magnify(0.07)
             Direction = False
-            sc = 400
+            zshift = 400
         End If
 
         If RadioButton2.Checked Then
             Magnify(2)
             Direction = True
-            sc = 1200
+            zshift = 1200
         End If
 
         If RadioButton3.Checked Then
             Magnify(2.5)
             Direction = True
-            sc = 3000
+            zshift = 3000
         End If
 
         ' Each model is pushed its own distance along Z after scaling.
         For a As Integer = 0 To loadedobjverts
-            Verts(a).Z += sc
+            Verts(a).Z += zshift
         Next
 
         Calc_centerpoint()
-        ' mc is captured before Make_Mesh appends the land, so it stays the ship's center. The
-        ' light and the camera sway around it.
-        mc = modelcenter  ' make a temp centerpoint for fly by 
+        ' shipcenter is captured before Make_Mesh appends the land, so it stays the ship's center.
+        ' The light and the camera sway around it.
+        shipcenter = modelcenter  ' make a temp centerpoint for fly by 
 
         Make_Mesh()
         light_brightness = 50
@@ -204,12 +204,12 @@ Public Class form1
             CheckBox2.Enabled = True
             If CheckBox2.Checked Then
                 Swidth = 0
-                Dim hh As Integer = 0
+                Dim tallest As Integer = 0
                 For count As Integer = 0 To Screen.AllScreens.Count - 1
                     Swidth += Screen.AllScreens(count).Bounds.Width
-                    If Screen.AllScreens(count).Bounds.Height > hh Then hh = Screen.AllScreens(count).Bounds.Height
+                    If Screen.AllScreens(count).Bounds.Height > tallest Then tallest = Screen.AllScreens(count).Bounds.Height
                 Next
-                Sheight = hh
+                Sheight = tallest
             End If
         Else
             CheckBox2.Checked = False
@@ -231,10 +231,10 @@ Public Class form1
         Me.Top = 0
         rec.Width = Swidth
         rec.Height = Sheight
-        ' bigarray holds colours and Zbuffer holds depths, one entry per pixel at x + y * Swidth.
-        ' They are reallocated here whenever the screen size changes.
+        ' Colourbuffer holds colours and Zbuffer holds depths, one entry per pixel at
+        ' x + y * Swidth. They are reallocated here whenever the screen size changes.
         size_array = Swidth * Sheight
-        Array.Resize(bigarray, size_array)
+        Array.Resize(Colourbuffer, size_array)
         Array.Resize(Zbuffer, size_array)
         ' Example: a width of 1920 gives a center X of 960.
         screencenter.X = Swidth >> 1
@@ -257,29 +257,29 @@ Public Class form1
 
         ' These names must match the keys written in SaveSettingsAsDefaultToolStripMenuItem_Click.
         ' Each default applies when a key is absent.
-        P_right = CBool(r2key.GetValue("flip", True))
-        CheckBox2.Checked = CBool(r2key.GetValue("span", False))
-        CheckBox3.Checked = CBool(r2key.GetValue("lgt", True))
-        NumericUpDown1.Value = CDec(r2key.GetValue("fps", 30))
-        RadioButton1.Checked = CBool(r2key.GetValue("md1", True))
-        RadioButton2.Checked = CBool(r2key.GetValue("md2", False))
-        RadioButton3.Checked = CBool(r2key.GetValue("md3", False))
-        CheckBox10.Checked = CBool(r2key.GetValue("shade", True))
-        TrackBar9.Value = CInt(r2key.GetValue("shiny", 43))
+        P_right = CBool(settingskey.GetValue("flip", True))
+        CheckBox2.Checked = CBool(settingskey.GetValue("span", False))
+        CheckBox3.Checked = CBool(settingskey.GetValue("lgt", True))
+        NumericUpDown1.Value = CDec(settingskey.GetValue("fps", 30))
+        RadioButton1.Checked = CBool(settingskey.GetValue("md1", True))
+        RadioButton2.Checked = CBool(settingskey.GetValue("md2", False))
+        RadioButton3.Checked = CBool(settingskey.GetValue("md3", False))
+        CheckBox10.Checked = CBool(settingskey.GetValue("shade", True))
+        TrackBar9.Value = CInt(settingskey.GetValue("shiny", 43))
 
-        shipr = CInt(r2key.GetValue("sr", 200))
-        shipg = CInt(r2key.GetValue("sg", 168))
-        shipb = CInt(r2key.GetValue("sb", 28))
+        shipr = CInt(settingskey.GetValue("sr", 200))
+        shipg = CInt(settingskey.GetValue("sg", 168))
+        shipb = CInt(settingskey.GetValue("sb", 28))
 
-        lightr = CInt(r2key.GetValue("r", 96))
-        lightg = CInt(r2key.GetValue("g", 96))
-        lightb = CInt(r2key.GetValue("b", 96))
+        lightr = CInt(settingskey.GetValue("r", 96))
+        lightg = CInt(settingskey.GetValue("g", 96))
+        lightb = CInt(settingskey.GetValue("b", 96))
 
         TrackBar3.Value = lightr
         TrackBar4.Value = lightg
         TrackBar5.Value = lightb
 
-        CheckBox1.Checked = CBool(r2key.GetValue("chkbox", False))
+        CheckBox1.Checked = CBool(settingskey.GetValue("chkbox", False))
         ' This loads the sliders with whichever colour set CheckBox1 now selects.
         CheckBox1_CheckedChanged(Me, Nothing)
         If CheckBox10.Checked Then
@@ -294,14 +294,14 @@ Public Class form1
     Sub Make_Mesh()
         ' The noise is reseeded on every rebuild, so each model change produces a new landscape.
         SimplexNoise.Noise.Seed = rng.Next(9999)
-        Dim var As Integer = 0
+        Dim nextx As Integer = 0
         Dim tempverts(gsizeX * gsizeY) As Vector3
         Dim temppolys(gsizeX * gsizeY * 2) As Poly
         Dim tcount As Integer = 0
         Dim pcount As Integer = 0
         For y As Integer = 1 To gsizeY - 1
             For x As Integer = 1 To gsizeX
-                var = x + 1
+                nextx = x + 1
                 ' The grid vertex for cell (x, y) is stored at x + y * gsizeX. Polygons below use
                 ' the same formula plus vertcount, which matches where Array.Copy places this
                 ' block in Verts.
@@ -312,13 +312,13 @@ Public Class form1
                 If x < gsizeX - 1 And y < gsizeY Then
 
                     temppolys(pcount).vert1 = x + y * gsizeX + vertcount
-                    temppolys(pcount).vert2 = var + y * gsizeX + vertcount
+                    temppolys(pcount).vert2 = nextx + y * gsizeX + vertcount
                     temppolys(pcount).vert3 = x + y * gsizeX + gsizeX + vertcount
                     pcount += 1
 
-                    temppolys(pcount).vert1 = var + (y * gsizeX + gsizeX) + vertcount
+                    temppolys(pcount).vert1 = nextx + (y * gsizeX + gsizeX) + vertcount
                     temppolys(pcount).vert2 = x + y * gsizeX + gsizeX + vertcount
-                    temppolys(pcount).vert3 = var + y * gsizeX + vertcount
+                    temppolys(pcount).vert3 = nextx + y * gsizeX + vertcount
                     pcount += 1
                 End If
             Next
@@ -338,18 +338,18 @@ Public Class form1
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         If animate Then
             If CheckBox3.Checked Then
-                ' The light orbits mc on a radius of 11000, and light_count steps 0.01 radians per
-                ' tick.
-                light.X = mc.X + 11000 * Math.Sin(light_count)
-                light.Y = modelcenter.Z + 11000 * Math.Cos(light_count)
+                ' The light orbits shipcenter on a radius of 11000, and light_angle steps 0.01 radians
+                ' per tick.
+                light.X = shipcenter.X + 11000 * Math.Sin(light_angle)
+                light.Y = modelcenter.Z + 11000 * Math.Cos(light_angle)
                 ' This keeps the light on the negative-Y side, above the land, because the land
                 ' sits at positive Y.
                 If light.Y > -0.1 Then
                     light.Y *= -2
                 End If
-                If light_count >= 360 Then
-                    light_count = 0
-                Else light_count += 0.01
+                If light_angle >= 360 Then
+                    light_angle = 0
+                Else light_angle += 0.01
                 End If
             Else
                 light.X = screencenter.X
@@ -361,14 +361,14 @@ Public Class form1
 
             ' The camera sways sideways by up to half the screen width, and its height follows the
             ' cosine term.
-            Dim lgt_pos% = mc.X + (screencenter.X * Math.Sin(cam_count))
-            Dim horiz% = mc.Y + (screencenter.Y * Math.Cos(cam_count))
-            camera.X = lgt_pos
-            camera.Y = -(180 + (10 + horiz * 0.16))
-            time_stuff.Start()
-            If cam_count < 0 Then
-                cam_count = 360
-            Else cam_count -= 0.01
+            Dim sway_x% = shipcenter.X + (screencenter.X * Math.Sin(cam_angle))
+            Dim sway_y% = shipcenter.Y + (screencenter.Y * Math.Cos(cam_angle))
+            camera.X = sway_x
+            camera.Y = -(180 + (10 + sway_y * 0.16))
+            draw_timer.Start()
+            If cam_angle < 0 Then
+                cam_angle = 360
+            Else cam_angle -= 0.01
             End If
 
             ' Each model sets Direction, which picks the scroll direction.
@@ -393,9 +393,9 @@ Public Class form1
                                                                                 Vector3.Multiply(Verts(vc), 1.8)
                                                                             End Sub)
             Makebmp()
-            time_stuff.Stop()
-            Label3.Text = (time_stuff.Elapsed.TotalMilliseconds.ToString("f2") & " ms (" & 1000 \ CLng(time_stuff.Elapsed.TotalMilliseconds) & " fps)")
-            time_stuff.Reset()
+            draw_timer.Stop()
+            Label3.Text = (draw_timer.Elapsed.TotalMilliseconds.ToString("f2") & " ms (" & 1000 \ CLng(draw_timer.Elapsed.TotalMilliseconds) & " fps)")
+            draw_timer.Reset()
         End If
     End Sub
 
@@ -405,13 +405,13 @@ Public Class form1
     End Sub
 
     Private Sub Clear_array()
-        Parallel.For(0, bigarray.Length, Sub(z As Integer)
-                                             bigarray(z) = -15034940
-                                             ' Every frame restarts with the background colour and
-                                             ' a depth larger than any drawn span, so the first
-                                             ' span to reach a pixel always passes the depth test.
-                                             Zbuffer(z) = 1862270976
-                                         End Sub)
+        Parallel.For(0, Colourbuffer.Length, Sub(z As Integer)
+                                                 Colourbuffer(z) = -15034940
+                                                 ' Every frame restarts with the background colour and
+                                                 ' a depth larger than any drawn span, so the first
+                                                 ' span to reach a pixel always passes the depth test.
+                                                 Zbuffer(z) = 1862270976
+                                             End Sub)
     End Sub
 
     Private Sub Nu_rasterPoly()
@@ -586,7 +586,7 @@ Public Class form1
                     ' Depth is stored as an Integer, and a smaller value is nearer. A pixel is
                     ' written only when it is nearer than what is already there.
                     If currentZ < Zbuffer(pos) Then
-                        bigarray(pos) = colour
+                        Colourbuffer(pos) = colour
                         Zbuffer(pos) = CInt(currentZ)
                     End If
                 End If
@@ -636,9 +636,9 @@ Public Class form1
             Dim bmData As BitmapData = bmp.LockBits(rec, ImageLockMode.WriteOnly, bmp.PixelFormat)
             Dim pNative As IntPtr = bmData.Scan0
             ' This copies size_array Integers straight into the locked bits. Format32bppRgb uses 4
-            ' bytes per pixel with no row padding, so bigarray must stay exactly Swidth * Sheight
-            ' long and match rec. Nu_config resizes all three together.
-            Marshal.Copy(bigarray, 0, pNative, size_array)
+            ' bytes per pixel with no row padding, so Colourbuffer must stay exactly
+            ' Swidth * Sheight long and match rec. Nu_config resizes all three together.
+            Marshal.Copy(Colourbuffer, 0, pNative, size_array)
             bmp.UnlockBits(bmData)
             picbox.Image = bmp
         End If
@@ -819,25 +819,25 @@ Public Class form1
     End Sub
 
     Private Sub SaveSettingsAsDefaultToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveSettingsAsDefaultToolStripMenuItem.Click
-        r2key.SetValue("flip", P_right)
-        r2key.SetValue("span", CheckBox2.Checked)
-        r2key.SetValue("lgt", CheckBox3.Checked)
-        r2key.SetValue("fps", NumericUpDown1.Value)
-        r2key.SetValue("md1", RadioButton1.Checked)
-        r2key.SetValue("md2", RadioButton2.Checked)
-        r2key.SetValue("md3", RadioButton3.Checked)
-        r2key.SetValue("shade", CheckBox10.Checked)
-        r2key.SetValue("shiny", TrackBar9.Value)
+        settingskey.SetValue("flip", P_right)
+        settingskey.SetValue("span", CheckBox2.Checked)
+        settingskey.SetValue("lgt", CheckBox3.Checked)
+        settingskey.SetValue("fps", NumericUpDown1.Value)
+        settingskey.SetValue("md1", RadioButton1.Checked)
+        settingskey.SetValue("md2", RadioButton2.Checked)
+        settingskey.SetValue("md3", RadioButton3.Checked)
+        settingskey.SetValue("shade", CheckBox10.Checked)
+        settingskey.SetValue("shiny", TrackBar9.Value)
 
-        r2key.SetValue("r", lightr)
-        r2key.SetValue("g", lightg)
-        r2key.SetValue("b", lightb)
+        settingskey.SetValue("r", lightr)
+        settingskey.SetValue("g", lightg)
+        settingskey.SetValue("b", lightb)
 
-        r2key.SetValue("sr", shipr)
-        r2key.SetValue("sg", shipg)
-        r2key.SetValue("sb", shipb)
+        settingskey.SetValue("sr", shipr)
+        settingskey.SetValue("sg", shipg)
+        settingskey.SetValue("sb", shipb)
 
-        r2key.SetValue("chkbox", CheckBox1.Checked)
+        settingskey.SetValue("chkbox", CheckBox1.Checked)
         MessageBox.Show("The current program settings have been saved as the new default setup")
     End Sub
 

@@ -156,11 +156,11 @@ Public Class JobTests
     Public Sub J09_MovingLight()
         Using f As form1 = Open()
             f.Timer1.Stop()
-            Dim count As Double = CDbl(Field(f, "light_count"))
+            Dim count As Double = CDbl(Field(f, "light_angle"))
             Tick(f)
             Dim light As Numerics.Vector3 = CType(Field(f, "light"), Numerics.Vector3)
-            Dim mc As Numerics.Vector3 = CType(Field(f, "mc"), Numerics.Vector3)
-            Assert.Equal(mc.X + 11000 * Math.Sin(count), light.X, 0.1)
+            Dim shipcenter As Numerics.Vector3 = CType(Field(f, "shipcenter"), Numerics.Vector3)
+            Assert.Equal(shipcenter.X + 11000 * Math.Sin(count), light.X, 0.1)
 
             f.CheckBox3.Checked = False
             Tick(f)

@@ -145,6 +145,6 @@ Module Ui
 
     ''' <summary>The frame that form1 drew last.</summary>
     Function Frame(f As form1) As Integer()
-        Return CType(CType(Field(f, "bigarray"), Integer()).Clone(), Integer())
+        Return CType(CType(Field(f, "Colourbuffer"), Integer()).Clone(), Integer())
     End Function
 End Module
