@@ -31,7 +31,7 @@ Public Class form1
         Dim Draw_poly As Boolean
     End Structure
     Dim polys(MAX) As Poly
-    Dim normals(MAX) As System.Numerics.Vector3
+    Dim normals(MAX) As Vector3
     Dim Colourbuffer(10), Zbuffer(10) As Integer
     Dim size_array As Integer
     Dim drawpolys As Boolean = True
@@ -60,8 +60,7 @@ Public Class form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim menu As Boolean = False
-        Dim args(10) As String
-        args = Environment.GetCommandLineArgs
+        Dim args() As String = Environment.GetCommandLineArgs
         If args.Length > 1 Then
             ' Args are matched by substring, and the "s" test runs last, so it overrides "c". "p"
             ' ends the process at once. With no argument, the panel is shown.
@@ -90,7 +89,6 @@ Public Class form1
         AddHandler picbox.MouseClick, AddressOf Form1_MouseClick
         AddHandler picbox.MouseMove, AddressOf form1_MouseMove
         AddHandler picbox.KeyPress, AddressOf Form1_KeyPress
-        AddHandler picbox.MouseClick, AddressOf Form1_MouseClick
 
         ' This builds a scene from the designer defaults before the saved settings are applied.
         CheckBox2_Click(Me, e)
@@ -546,8 +544,8 @@ Public Class form1
         For yy As Integer = CInt(vec0.Y) To CInt(vec2.Y)
             ' Both edges are interpolated from the bottom vertex toward the apex vec0, one
             ' scanline at a time.
-            leftside = Vector3.Lerp(vec1, vec0, (CSng(yy) - vec2.Y) / (vec0.Y - vec1.Y))
-            rightside = Vector3.Lerp(vec2, vec0, (CSng(yy) - vec2.Y) / (vec0.Y - vec2.Y))
+            leftside = Vector3.Lerp(vec1, vec0, (yy - vec2.Y) / (vec0.Y - vec1.Y))
+            rightside = Vector3.Lerp(vec2, vec0, (yy - vec2.Y) / (vec0.Y - vec2.Y))
             DrawX(leftside, rightside, colour, f)
         Next yy
     End Sub
@@ -558,8 +556,8 @@ Public Class form1
         ' Flattop stops one row short of its bottom vertex, while Flatbottom includes its last
         ' row.
         For yy As Integer = CInt(vec0.Y) To CInt(vec2.Y - 1)
-            leftside = Vector3.Lerp(vec1, vec2, (CSng(yy) - vec2.Y) / (vec1.Y - vec2.Y))
-            rightside = Vector3.Lerp(vec0, vec2, (CSng(yy) - vec2.Y) / (vec0.Y - vec2.Y))
+            leftside = Vector3.Lerp(vec1, vec2, (yy - vec2.Y) / (vec1.Y - vec2.Y))
+            rightside = Vector3.Lerp(vec0, vec2, (yy - vec2.Y) / (vec0.Y - vec2.Y))
             DrawX(leftside, rightside, colour, f)
         Next yy
     End Sub
@@ -684,15 +682,13 @@ Public Class form1
 
     Private Sub Read_obj(fn As String)
         Dim sr As New StreamReader(fn)
-        Dim read_buffer As String : read_buffer = Nothing
-        Dim firstletters As String : firstletters = Nothing
+        Dim read_buffer As String
+        Dim firstletters As String
         ' Face indices in OBJ files start at 1, so vertices are stored from index 1 and a face's
         ' numbers index Verts directly. Magnify, Center and Calc_centerpoint also start at 1 for
         ' this reason.
         Dim verts_loaded As Integer = 1
-        Dim facecount As Integer = 1
         Dim pc As Integer = 0
-        Dim fc As Integer = 0
         Dim floats(3) As Single
         While sr.EndOfStream = False
 
@@ -718,9 +714,7 @@ Public Class form1
                     Verts(verts_loaded).X = floats(0)
                     Verts(verts_loaded).Y = floats(1)
                     Verts(verts_loaded).Z = floats(2)
-                    ' facecount is only incremented here.
                     verts_loaded += 1
-                    facecount += 1
                     If verts_loaded = MAX Then MessageBox.Show("Maximum Vertex limit Reached" & vbCrLf & verts_loaded & vbCrLf & "Import canceled") : Exit Sub
                 Case "f "
                     Dim a As Integer = 3 ' put ptr just past  'f '
@@ -775,14 +769,12 @@ Public Class form1
                             polys(pc).vert2 = CInt(floats(1))
                             polys(pc).vert3 = CInt(floats(2))
                             pc += 1
-                            fc += 1
                             polys(pc).vert1 = CInt(floats(0))
                             polys(pc).vert2 = CInt(floats(2))
                             polys(pc).vert3 = CInt(floats(3))
                         End If
                     End If
                     pc += 1
-                    fc += 1
                     If pc = MAX Then MessageBox.Show("Maximum Polygon limit Reached" & vbCrLf & vbCrLf & "Import canceled") : Exit Sub
             End Select
         End While
